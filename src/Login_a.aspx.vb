@@ -40,7 +40,7 @@ Public Class Login_a
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
 
-        Response.Redirect("http://203.0.113.10/sicep/Account/Log-alu.aspx")
+        Response.Redirect(WebConfigurationManager.AppSettings("urlLoginAlumno"))
 
     End Sub
 

@@ -32,7 +32,7 @@ Public Class consulta_ua
 
 
     Protected Sub btnSafe_Click(sender As Object, e As EventArgs) Handles btnSafe.Click
-        Conn = New SqlConnection("server = dbserver.example; user id=app_user;persist security info=True;initial catalog=AcademicDb;password=<password>")
+        Conn = New SqlConnection(WebConfigurationManager.ConnectionStrings("academicConn").ConnectionString)
 
         Using Conn
 

@@ -52,6 +52,7 @@ Partial Public Class Login_mat_a
                 CelEscuelad = CeldasEscuela(1)
                 Session("Escuela") = CelEscuela.Text
                 Session("Escuelad") = CelEscuelad.Text
+                Session("strUsuario") = txtUsuario.Text
                 Response.Redirect("matricula_alu.aspx")
 
         End Select

@@ -30,7 +30,7 @@ Public Class matricula_alu
         vregistro = txtRegistro.Text
         ' Each Fill opens the closed connection and closes it again, so the several adapters share
         ' it one after another.
-        Dim SqlConn As New SqlClient.SqlConnection("server = dbserver.example; user id=USUARIO_BD;persist security info=True;initial catalog=ZENVANO;password=CONTRASENA_BD")
+        Dim SqlConn As New SqlClient.SqlConnection(WebConfigurationManager.ConnectionStrings("zenvanoConn").ConnectionString)
         ' The inner joins mean a student without a matching program, nationality or school row
         ' counts as not found. A NULL surname or name part can null the whole name under the
         ' default NULL concatenation.

@@ -50,7 +50,7 @@ Public Class trayectoria
 
         registro = txtRegistros.Text
 
-        con = New SqlConnection("server = dbserver.example; user id=app_user;persist security info=True;initial catalog=ZENVANO;password=<password>")
+        con = New SqlConnection(WebConfigurationManager.ConnectionStrings("zenvanoConn").ConnectionString)
 
         'CONSULTA PARA SABER SI ALUMNO ADEUDA MATERIA
         daReprobadas = New SqlDataAdapter("SELECT REGISTRO FROM Inscripciones WHERE Registro = @registro AND CveProfesor <> '2007-CT' and Calificacion < '8' AND CVEPERIODO <> 'P2.21'", con)
