@@ -8,7 +8,8 @@ ROOT=$PWD
 RUN=$ROOT/.run
 
 stop() {
-  for f in "$RUN"/*.pid; do
+  for name in nginx fastcgi tds postgresql; do
+    f=$RUN/$name.pid
     [ -f "$f" ] || continue
     pid=$(head -1 "$f")
     kill "$pid" 2>/dev/null || true
@@ -49,7 +50,7 @@ PGPASSWORD=sicep psql -q -v ON_ERROR_STOP=1 -h 127.0.0.1 -U sicep -d sicep -f st
 
 nohup dotnet "$RUN/tds/TdsServer.dll" > "$RUN/tds.log" 2>&1 &
 echo $! > "$RUN/tds.pid"
-PATH=$RUN/bin:$PATH MONO_IOMAP=all nohup fastcgi-mono-server4 /applications=/:"$ROOT/src/" /socket=tcp:127.0.0.1:9000 > "$RUN/fastcgi.log" 2>&1 &
+PATH=$RUN/bin:$PATH nohup fastcgi-mono-server4 /applications=/:"$ROOT/src/" /socket=tcp:127.0.0.1:9000 > "$RUN/fastcgi.log" 2>&1 &
 echo $! > "$RUN/fastcgi.pid"
 cat > "$RUN/nginx.conf" <<EOF
 pid $RUN/nginx.pid;
