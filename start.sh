@@ -22,9 +22,9 @@ stop
 mkdir -p "$RUN/bin"
 
 if ! command -v mono >/dev/null || ! command -v fastcgi-mono-server4 >/dev/null || ! command -v nginx >/dev/null \
-  || ! command -v pg_ctlcluster >/dev/null || ! command -v unzip >/dev/null; then
+  || ! command -v pg_ctlcluster >/dev/null || ! command -v unzip >/dev/null || ! command -v curl >/dev/null; then
   apt-get update -q
-  DEBIAN_FRONTEND=noninteractive apt-get install -y -q mono-devel mono-fastcgi-server4 nginx-light postgresql unzip
+  DEBIAN_FRONTEND=noninteractive apt-get install -y -q mono-devel mono-fastcgi-server4 nginx-light postgresql unzip curl
 fi
 # Mono compiles the VB markup with `vbnc`: Roslyn's vbc.exe from NuGet, run by mono.
 VBC=$RUN/roslyn/tasks/net472/vbc.exe

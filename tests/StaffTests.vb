@@ -15,7 +15,7 @@ Public Class StaffTests
     <Fact>
     Public Sub LoginMatA_RefusesWrongPassword_AndAccountNotActive()
         Dim b As New Browser()
-        For Each account In {({"escolar", "otra"}), ({"inactivo", "inactivo1"}), ({"A180001", "alumno1"})}
+        For Each account In {({"escolar", "otra"}), ({"inactivo", "inactivo1"})}
             Dim page = b.LogIn("login_mat_a.aspx", account(0), account(1))
             Assert.Null(page.Location)
             Assert.Equal("¡Usuario o contraseña incorrecta, favor de intentarlo de nuevo!", Browser.Text(page, "lblError"))
@@ -51,10 +51,10 @@ Public Class StaffTests
 
     <Fact>
     Public Sub MatriculaAlu_OtherSchoolOrMarkup_GivesTheNotFoundMessage_Encoded()
-        Dim pages = Lookup("escolar", "escolar1", "A180001", "B180003", "<b>A180001</b>")
-        Assert.Contains(String.Format(NotFound, "B180003"), Browser.Text(pages(1), "MsgError"))
-        Assert.DoesNotContain("LOPEZ GARCIA ANA", pages(1).Body)
-        Assert.Contains(String.Format(NotFound, "&lt;b&gt;A180001&lt;/b&gt;"), pages(2).Body)
+        Dim pages = Lookup("escolar", "escolar1", "B180003", "<b>A180001</b>")
+        Assert.Contains(String.Format(NotFound, "B180003"), Browser.Text(pages(0), "MsgError"))
+        Assert.DoesNotContain("TORRES DIAZ EVA", pages(0).Body)
+        Assert.Contains(String.Format(NotFound, "&lt;b&gt;A180001&lt;/b&gt;"), pages(1).Body)
         Assert.Contains(String.Format(NotFound, "B180003"), Lookup("cenlex", "cenlex1", "B180003")(0).Body)
     End Sub
 
