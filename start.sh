@@ -22,20 +22,16 @@ stop
 mkdir -p "$RUN/bin"
 
 if ! command -v mono >/dev/null || ! command -v fastcgi-mono-server4 >/dev/null || ! command -v nginx >/dev/null \
-  || ! command -v pg_ctlcluster >/dev/null || ! command -v unzip >/dev/null || ! command -v curl >/dev/null; then
+  || ! command -v pg_ctlcluster >/dev/null || ! command -v curl >/dev/null; then
   apt-get update -q
-  DEBIAN_FRONTEND=noninteractive apt-get install -y -q mono-devel mono-fastcgi-server4 nginx-light postgresql unzip curl
+  DEBIAN_FRONTEND=noninteractive apt-get install -y -q mono-devel mono-fastcgi-server4 nginx-light postgresql curl
 fi
-# Mono compiles the VB markup with `vbnc`: Roslyn's vbc.exe from NuGet, run by mono.
-VBC=$RUN/roslyn/tasks/net472/vbc.exe
-if [ ! -f "$VBC" ]; then
-  curl -sSfL -o "$RUN/roslyn.nupkg" https://api.nuget.org/v3-flatcontainer/microsoft.net.compilers.toolset/4.14.0/microsoft.net.compilers.toolset.4.14.0.nupkg
-  unzip -q -o "$RUN/roslyn.nupkg" -d "$RUN/roslyn"
-fi
-printf '#!/bin/sh\nexec mono "%s" /nologo "$@"\n' "$VBC" > "$RUN/bin/vbnc"
-chmod +x "$RUN/bin/vbnc"
 
 dotnet build src/WebSicep.vbproj -nologo -v q
+# Mono compiles the VB markup with `vbnc`: Roslyn's vbc.exe, which the build's restore downloads.
+VBC=${NUGET_PACKAGES:-$HOME/.nuget/packages}/microsoft.net.compilers.toolset/4.14.0/tasks/net472/vbc.exe
+printf '#!/bin/sh\nexec mono "%s" /nologo "$@"\n' "$VBC" > "$RUN/bin/vbnc"
+chmod +x "$RUN/bin/vbnc"
 dotnet build stubs/TdsServer/TdsServer.vbproj -nologo -v q -o "$RUN/tds"
 
 # PostgreSQL holds the stand-in's database; a cluster this script starts is stopped with the rest.
