@@ -22,8 +22,8 @@ Public Class Login_a
 
         Using Conn
             Adp = New SqlDataAdapter("SELECT Registro, Curp  FROM Alumnos  WHERE Registro = @Registro AND Pwd = @Pwd", Conn)
-            Adp.SelectCommand.Parameters.AddWithValue("@Registro", txtUsuario.Text)
-            Adp.SelectCommand.Parameters.AddWithValue("@Pwd", txtPwd.Text)
+            Adp.SelectCommand.Parameters.AddWithValue("@Registro", Usuario)
+            Adp.SelectCommand.Parameters.AddWithValue("@Pwd", Pwd)
 
             Adp.Fill(DsValidaUsuario, "Usuario")
 

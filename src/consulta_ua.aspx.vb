@@ -9,8 +9,8 @@ Public Class consulta_ua
         Dim DsUa As New DataSet
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        lblEscuela.Text = Session("Escuela").ToString
-        lblEscuelad.Text = Session("Escuelad").ToString
+        lblEscuela.Text = Session("Escuela")
+        lblEscuelad.Text = Session("Escuelad")
         getCargaPrograma()
     End Sub
 

@@ -24,8 +24,8 @@ Public Class login_e
 
         Using Conn
             Adp = New SqlDataAdapter("SELECT *  FROM Usuarios  WHERE Usuario = @Usuario AND Contraseña = @Contrasena AND Nivel= @Nivel", Conn)
-            Adp.SelectCommand.Parameters.AddWithValue("@Usuario", txtUsuario.Text)
-            Adp.SelectCommand.Parameters.AddWithValue("@Contrasena", txtPwd.Text)
+            Adp.SelectCommand.Parameters.AddWithValue("@Usuario", Usuario)
+            Adp.SelectCommand.Parameters.AddWithValue("@Contrasena", Pwd)
             Adp.SelectCommand.Parameters.AddWithValue("@Nivel", CStr(Nivel))
 
             Adp.Fill(DsValidaUsuario, "Usuario")

@@ -22,8 +22,8 @@ Partial Public Class Login_mat_a
             Dim DadValida As New SqlDataAdapter("SELECT DISTINCT Usuarios.Escuela, CAT_ESCUELA.DESCRIPCION FROM Usuarios INNER JOIN CAT_ESCUELA ON Usuarios.Escuela = CAT_ESCUELA." + _
                                                 "CLAVE  WHERE Usuarios.Usuario = @Usuario AND Usuarios.Contraseña = @Pwd" + _
                                                 " AND Usuarios.Nivel = '3' AND Usuarios.Situacion = 'A'", Conn)
-            DadValida.SelectCommand.Parameters.AddWithValue("@Usuario", txtUsuario.Text)
-            DadValida.SelectCommand.Parameters.AddWithValue("@Pwd", txtPwd.Text)
+            DadValida.SelectCommand.Parameters.AddWithValue("@Usuario", Usuario)
+            DadValida.SelectCommand.Parameters.AddWithValue("@Pwd", Pwd)
             DadValida.Fill(DsValidaUsuario, "Usuario")
             Return CByte(DsValidaUsuario.Tables("Usuario").Rows.Count)
         End Using

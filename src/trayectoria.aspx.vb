@@ -66,9 +66,9 @@ Public Class trayectoria
         daDatos.SelectCommand.Parameters.AddWithValue("@registro", registro)
         daDatos.Fill(dsDatos, "Datos")
 
-        ' Item(1) is the IPA column. Rows(0) throws when no ALUMNOS row matches the registration
-        ' number.
-        Label4.Text = dsDatos.Tables("Datos").Rows(0).Item(1)
+        ' Item(1) is the IPA column. Label4 stays empty when no ALUMNOS row matches the
+        ' registration number.
+        If dsDatos.Tables("Datos").Rows.Count <> 0 Then Label4.Text = dsDatos.Tables("Datos").Rows(0).Item(1)
 
         'CONSULTA PARA OBTENER LOS DATOS DEL ALUMNO
         daAlumnos = New SqlDataAdapter("SELECT UPPER(ALUMNOS.ApPaterno + ' ' + ALUMNOS.ApMaterno + ' ' + ALUMNOS.Nombres) AS [NOMBRE DEL ALUMNO], UPPER(dbo.NombreEscuela(ALUMNOS.CveEscuela)) AS ESCUELA, UPPER(dbo.NombrePrograma(ALUMNOS.CvePrograma)) AS PROGRAMA, dbo.CreditosAlumno(@registro) AS [CREDITOS CURSADOS], Alumnos.Situacion as SITUACION FROM ALUMNOS WHERE ALUMNOS.Registro = @registro", con)
@@ -80,42 +80,41 @@ Public Class trayectoria
         dgAlumno.DataSource = dmAlumnos.Tables("Alumno").DefaultView
         dgAlumno.DataBind()
 
-        ' Selecting row 0 lets SelectedRow expose the single student row. Cell indexes follow the
-        ' SELECT column order: 0 name, 1 school, 2 program, 3 credits, 4 status.
-        dgAlumno.SelectedIndex = 0
+        If Cr <> 0 Then
+            ' With a student row, selecting row 0 lets SelectedRow expose it. Cell indexes follow the
+            ' SELECT column order: 0 name, 1 school, 2 program, 3 credits, 4 status.
+            dgAlumno.SelectedIndex = 0
 
-        CeldasNombre = dgAlumno.SelectedRow.Cells
-        CelNombre = CeldasNombre(0)
+            CeldasNombre = dgAlumno.SelectedRow.Cells
+            CelNombre = CeldasNombre(0)
 
-        lblNomre.Text = CelNombre.Text
+            lblNomre.Text = CelNombre.Text
 
-        CeldasEscula = dgAlumno.SelectedRow.Cells
-        CelEscuela = CeldasEscula(1)
+            CeldasEscula = dgAlumno.SelectedRow.Cells
+            CelEscuela = CeldasEscula(1)
 
-        lblEscuela.Text = CelEscuela.Text
+            lblEscuela.Text = CelEscuela.Text
 
-        CeldasPrograma = dgAlumno.SelectedRow.Cells
-        CelPrograma = CeldasPrograma(2)
+            CeldasPrograma = dgAlumno.SelectedRow.Cells
+            CelPrograma = CeldasPrograma(2)
 
-        lblPrograma.Text = CelPrograma.Text
+            lblPrograma.Text = CelPrograma.Text
 
-        CeldasCreditos = dgAlumno.SelectedRow.Cells
-        CelCreditos = CeldasNombre(3)
+            CeldasCreditos = dgAlumno.SelectedRow.Cells
+            CelCreditos = CeldasNombre(3)
 
-        lblCreditos.Text = CelCreditos.Text
+            lblCreditos.Text = CelCreditos.Text
 
-        CeldasSituacion = dgAlumno.SelectedRow.Cells
-        CelSituacion = CeldasSituacion(4)
+            CeldasSituacion = dgAlumno.SelectedRow.Cells
+            CelSituacion = CeldasSituacion(4)
 
-        lblSituacion.Text = CelSituacion.Text
+            lblSituacion.Text = CelSituacion.Text
+        End If
 
         'CONSULTA PARA SABER SI EL ALUMNO ESTA INSCRITO EN EL PERIODO ACTUAL
         daPeriodosActuales = New SqlDataAdapter("SELECT REGISTRO FROM Inscripciones WHERE Registro = @registro AND CVEPERIODO = 'P2.22'", con)
         daPeriodosActuales.SelectCommand.Parameters.AddWithValue("@registro", registro)
         daPeriodosActuales.Fill(dsPeriodosActuales, "PeriodoActual")
-
-        'Este contador se utilizara para saber si el alumno esta inscrito en el periodo actual
-        lblReprobadas.Text = dsPeriodosActuales.Tables("PeriodoActual").Rows.Count
 
         'Se deplegara un mensaje que indica si el alumno esta inscrito en el periodo actual
         If dsPeriodosActuales.Tables("PeriodoActual").Rows.Count <> 0 Then

@@ -70,6 +70,10 @@ Public Class StaffTests
 
     <Fact>
     Public Sub ConsultaUa_ListsTheSchoolsProgrammes_AndTheChosenOnesUnits()
+        Dim noSession = New Browser().Get("consulta_ua.aspx")
+        Assert.Equal(Net.HttpStatusCode.OK, noSession.Status)
+        Assert.DoesNotContain("<option", noSession.Body)
+
         Dim b As New Browser()
         b.LogIn("login_mat_a.aspx", "escolar", "escolar1")
         Dim page = b.Get("consulta_ua.aspx")
