@@ -1,4 +1,4 @@
-<%@ Page Title="Acceso" Language="vb" AutoEventWireup="false" MasterPageFile="~/Site.2.Master" CodeBehind="login_e.aspx.vb" Inherits="WebSicep.login_e" %>
+<%@ Page Title="Acceso" Language="vb" AutoEventWireup="false" MasterPageFile="~/SiteMaster.Master" CodeBehind="login_e.aspx.vb" Inherits="WebSicep.login_e" %>
 <asp:Content ID="Content1" ContentPlaceHolderID="MainContent" runat="server">
     <asp:Panel ID="pnLogin" runat="server">
         <asp:Label ID="lblUser" runat="server" Text="Usuario:" AssociatedControlID="txtUsuario"></asp:Label>

@@ -1,4 +1,4 @@
-<%@ Page Title="Acceso" Language="vb" AutoEventWireup="false" MasterPageFile="~/Site.2.Master" CodeBehind="login_f.aspx.vb" Inherits="WebSicep.login_f" %>
+<%@ Page Title="Acceso" Language="vb" AutoEventWireup="false" MasterPageFile="~/SiteMaster.Master" CodeBehind="login_f.aspx.vb" Inherits="WebSicep.login_f" %>
 <asp:Content ID="Content1" ContentPlaceHolderID="MainContent" runat="server">
     <asp:Panel ID="pnLogin" runat="server">
         <asp:Label ID="lblUser" runat="server" Text="Usuario:" AssociatedControlID="txtUsuario"></asp:Label>

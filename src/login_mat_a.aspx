@@ -1,4 +1,4 @@
-<%@ Page Title="Acceso" Language="vb" AutoEventWireup="false" MasterPageFile="~/Site.2.Master" CodeBehind="login_mat_a.aspx.vb" Inherits="WebSicep.Login_mat_a" %>
+<%@ Page Title="Acceso" Language="vb" AutoEventWireup="false" MasterPageFile="~/SiteMaster.Master" CodeBehind="login_mat_a.aspx.vb" Inherits="WebSicep.Login_mat_a" %>
 <asp:Content ID="Content1" ContentPlaceHolderID="MainContent" runat="server">
     <asp:Panel ID="pnLogin" runat="server">
         <asp:Label ID="lblUser" runat="server" Text="Usuario:" AssociatedControlID="txtUsuario"></asp:Label>
