@@ -17,7 +17,7 @@ Public Class login_e
     Dim DsValidaUsuario As New DataSet
 
     Private Function ValidaUsuario(ByVal Usuario As String, ByVal Pwd As String)
-        Dim Nivel As Byte = "3"
+        Dim Nivel As String = "3"
 
         Dim Adp As SqlDataAdapter
 
@@ -26,7 +26,7 @@ Public Class login_e
             Adp = New SqlDataAdapter("SELECT *  FROM Usuarios  WHERE Usuario = @Usuario AND Contraseña = @Contrasena AND Nivel= @Nivel", Conn)
             Adp.SelectCommand.Parameters.AddWithValue("@Usuario", Usuario)
             Adp.SelectCommand.Parameters.AddWithValue("@Contrasena", Pwd)
-            Adp.SelectCommand.Parameters.AddWithValue("@Nivel", CStr(Nivel))
+            Adp.SelectCommand.Parameters.AddWithValue("@Nivel", Nivel)
 
             Adp.Fill(DsValidaUsuario, "Usuario")
 

@@ -101,7 +101,7 @@ Public Class trayectoria
             lblPrograma.Text = CelPrograma.Text
 
             CeldasCreditos = dgAlumno.SelectedRow.Cells
-            CelCreditos = CeldasNombre(3)
+            CelCreditos = CeldasCreditos(3)
 
             lblCreditos.Text = CelCreditos.Text
 
